@@ -21,9 +21,9 @@ Friend Class SelectedEditor
 			' unchanged.
 			result = value
 		Else
-			' The property name is taken as the second space-separated word of the context
-			' text and matched against the four names below.
-			Dim Input As String() = Split(context.ToString)
+			' The opened property's name, from the context's PropertyDescriptor, is Input(1)
+			' and matched against the four names below.
+			Dim Input As String() = {"", context.PropertyDescriptor.Name}
 			Dim ABComTCP As ABComTCP = CType(context.Instance, ABComTCP)
 
 			Dim frmShow As New CommSettings
@@ -49,6 +49,8 @@ Friend Class SelectedEditor
 			ABComTCP.CommParity = CType(System.Enum.Parse(GetType(System.IO.Ports.Parity), frmShow.Parity), IO.Ports.Parity)
 			ABComTCP.CommStopBits = CType(System.Enum.Parse(GetType(System.IO.Ports.StopBits), frmShow.StopBit), IO.Ports.StopBits)
 			ABComTCP.CommHandshaking = CType(System.Enum.Parse(GetType(System.IO.Ports.Handshake), frmShow.FlowControl), IO.Ports.Handshake)
+			ABComTCP.CommDTREnable = frmShow.DTR
+			ABComTCP.CommRTSEnable = frmShow.RTS
 
 			If Trim(Input(1)) = "CommPort" Then
 				result = frmShow.CommPort

@@ -38,6 +38,8 @@ Friend Class SelectedEditor
 			frmShow.DTR = ABComTCP.CommDTREnable
 			frmShow.RTS = ABComTCP.CommRTSEnable
 			frmShow.ShowDialog()
+			frmShow.Dispose()
+			If frmShow.DialogResult <> DialogResult.OK Then Return value
 			' Combined string in "baud,parity,bits,stop" order, for example "9600,None,8,One".
 			Dim CommSettingValue As String = (frmShow.BaudRate & "," & frmShow.Parity & "," & frmShow.Bits & "," & frmShow.StopBit)
 

@@ -43,6 +43,7 @@ Public Class SelectedEditorTests
 	End Sub
 
 	<Fact> Sub CancelOrNoEditorServiceChangesNothing()
+		Component.CommBaudRate = 4800
 		Dim Before As String = Settings()
 		Assert.Equal("9600,None,8,One", Edit("CommSettings", False))
 		Assert.Equal("9600,None,8,One", Edit("CommSettings", WithService:=False))

@@ -21,9 +21,8 @@ Friend Class SelectedEditor
 			' unchanged.
 			result = value
 		Else
-			' The opened property's name, from the context's PropertyDescriptor, is Input(1)
-			' and matched against the four names below.
-			Dim Input As String() = {"", context.PropertyDescriptor.Name}
+			' The opened property's name is matched against the four names below.
+			Dim PropertyName As String = context.PropertyDescriptor.Name
 			Dim ABComTCP As ABComTCP = CType(context.Instance, ABComTCP)
 
 			Dim frmShow As New CommSettings
@@ -54,13 +53,13 @@ Friend Class SelectedEditor
 			ABComTCP.CommDTREnable = frmShow.DTR
 			ABComTCP.CommRTSEnable = frmShow.RTS
 
-			If Trim(Input(1)) = "CommPort" Then
+			If PropertyName = "CommPort" Then
 				result = frmShow.CommPort
-			ElseIf Trim(Input(1)) = "CommSettings" Then
+			ElseIf PropertyName = "CommSettings" Then
 				result = CommSettingValue
-			ElseIf Trim(Input(1)) = "CommBaudRate" Then
+			ElseIf PropertyName = "CommBaudRate" Then
 				result = CInt(frmShow.BaudRate)
-			ElseIf Trim(Input(1)) = "CommDataBits" Then
+			ElseIf PropertyName = "CommDataBits" Then
 				result = CInt(frmShow.Bits)
 			End If
 		End If
